@@ -38,6 +38,11 @@ Module modStartup
 
     Public JSONSettings As New JsonSerializerSettings
 
+    Public objService As New objNorrimexService.BarCodeService
+    Public sUserKey As String
+    Public Rijn As New RijndaelString
+    Public sBarCodes() As String
+
     Private Function ProcessRunningMode()
         ' True only when exactly one argument follows the executable and it is "TS" in any letter
         ' case.

@@ -1,0 +1,47 @@
+Imports System.IO
+
+Public Class SecurityTests
+    <Fact>
+    Public Sub EncryptionRoundTripsStringsAndBytes()
+        Dim crypto As New Encryption
+        Dim bytes As Byte() = {0, 1, 2, 200, 255, 42}
+
+        Assert.Equal(bytes, crypto.Decrypt(crypto.Encrypt(bytes)))
+        Assert.NotEqual("order 1234", crypto.Encrypt("order 1234"))
+        Assert.Equal("order 1234", crypto.Decrypt(crypto.Encrypt("order 1234")))
+    End Sub
+
+    <Fact>
+    Public Sub RijndaelQueryStringDecryptsToItsVariables()
+        Dim rijndael As New RijndaelString
+        Dim query As String = rijndael.EncryptVariablesForQuerystring("ordercode=4711")
+
+        Dim variables = rijndael.DecryptToStringDistionary(query)
+
+        Assert.Equal("4711", variables("ordercode"))
+        Assert.True(variables.ContainsKey("time"))
+        Assert.Equal(4711, rijndael.VariableFromEncryptedString(query, "ordercode"))
+        Assert.Equal(0, rijndael.DaysOld(query))
+    End Sub
+
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub SettingsSaveReadBackAndDelete(ByVal encrypted As Boolean)
+        Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Dim writer As New Settings(True) With {.AlternateFullFilename = file, .Encrypt = encrypted}
+        writer.SaveSetting("Scanner", "Port", "COM3")
+        writer.SaveSetting("Scanner", "Battery", True)
+
+        Dim reader As New Settings(True) With {.AlternateFullFilename = file, .Encrypt = encrypted}
+        Assert.Equal("COM3", reader.GetSetting("Scanner", "Port", "none"))
+        Assert.True(reader.GetSetting("Scanner", "Battery", False))
+
+        Assert.True(reader.DeleteSetting("Scanner", "Port"))
+        reader.SaveSetting("Scanner", "Battery", False)
+        Dim after As New Settings(True) With {.AlternateFullFilename = file, .Encrypt = encrypted}
+        Assert.Equal("none", after.GetSetting("Scanner", "Port", "none"))
+        Assert.False(after.GetSetting("Scanner", "Battery", True))
+        IO.File.Delete(file)
+    End Sub
+End Class

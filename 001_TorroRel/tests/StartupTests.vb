@@ -1,0 +1,60 @@
+Imports Newtonsoft.Json.Linq
+
+Public Class StartupTests
+    <Fact>
+    Public Sub QtyCodesAndRepeatScansShapeTheEncodedList()
+        BarcodeListReset()
+        scannerLastBarcodeIndex = -1
+        scannerID = "0x1A2B"
+        pcUUID = "PC-1"
+        For Each code In {"QTY4", "1234", "1234", "5678", "QTY5", "QTY3", "90", "QTY2", "QTY0"}
+            BarcodeListAdd(code)
+        Next
+
+        Dim frame As String = EncodeDataFrame()
+
+        Assert.StartsWith("?uuid=0x1A2B-PC-1&tick=" & tick & "&list=", frame)
+        Dim list As JArray = JArray.Parse(frame.Substring(frame.IndexOf("&list=") + 6))
+        Assert.Equal({1234D, 2D, 5678D, 8D, 90D, 1D}, list.Select(Function(v) v.Value(Of Decimal)()))
+        BarcodeListReset()
+    End Sub
+
+    <Fact>
+    Public Sub TheShippedConfigLoadsAndValidates()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+
+        configSettings = CallStartup("LoadConfig")
+
+        Assert.True(CallStartup("ValidateConfig"))
+        Assert.StartsWith("http://localhost:", configSettings.attachRedirect)
+    End Sub
+
+    <Fact>
+    Public Sub TheLogWindowShowsTheLatestStateMessageAndSurvivesClosing()
+        objMain.Show()
+        scannerStateMessage = "Searching for scanner COM Port.."
+        Pump(700)
+        scannerStateMessage = "Scanner connected (COM3)"
+        Pump(700)
+        Assert.EndsWith("Searching for scanner COM Port.." & vbCrLf & "Scanner connected (COM3)" & vbCrLf, objMain.txtLog.Text)
+
+        objMain.Close()
+        Pump(100)
+        Assert.False(objMain.IsDisposed)
+        Assert.False(objMain.Visible)
+
+        objMain.Show()
+        Assert.True(objMain.Visible)
+        objMain.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub TheVersionMenuShowsTheVersion()
+        objMenu2.PerformClick()
+        Pump(100)
+
+        Dim shown As frmVersion = Application.OpenForms.OfType(Of frmVersion)().Single()
+        Assert.Equal("Version " & Application.ProductVersion, shown.lblVersion.Text)
+        shown.Close()
+    End Sub
+End Class
