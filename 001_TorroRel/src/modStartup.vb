@@ -220,7 +220,7 @@ Module modStartup
 
         scannerID = "0x"
         ' Hex does not pad, so a byte of 5 appends "5" rather than "05".
-        For i = 0 To e
+        For i = 0 To e - 1
             scannerID &= Hex(id(i))
         Next
 
@@ -235,6 +235,7 @@ Module modStartup
 
     Public Sub BarcodeListReset()
         barcodes.Clear()
+        scannerLastBarcodeIndex = -1
     End Sub
 
     ''' <summary>

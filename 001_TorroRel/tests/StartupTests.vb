@@ -1,5 +1,3 @@
-Imports Newtonsoft.Json.Linq
-
 Public Class StartupTests
     <Fact>
     Public Sub QtyCodesAndRepeatScansShapeTheEncodedList()
@@ -14,8 +12,20 @@ Public Class StartupTests
         Dim frame As String = EncodeDataFrame()
 
         Assert.StartsWith("?uuid=0x1A2B-PC-1&tick=" & tick & "&list=", frame)
-        Dim list As JArray = JArray.Parse(frame.Substring(frame.IndexOf("&list=") + 6))
-        Assert.Equal({1234D, 2D, 5678D, 8D, 90D, 1D}, list.Select(Function(v) v.Value(Of Decimal)()))
+        Assert.Equal({1234D, 2D, 5678D, 8D, 90D, 1D}, EncodedList(frame))
+        BarcodeListReset()
+    End Sub
+
+    <Fact>
+    Public Sub AQtyCodeFirstInTheBatchAfterASubmitIsIgnored()
+        BarcodeListAdd("1234")
+        BarcodeListAdd("5678")
+        BarcodeListReset()
+
+        BarcodeListAdd("QTY2")
+        BarcodeListAdd("90")
+
+        Assert.Equal({90D, 1D}, EncodedList(EncodeDataFrame()))
         BarcodeListReset()
     End Sub
 

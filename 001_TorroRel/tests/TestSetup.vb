@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports Newtonsoft.Json.Linq
 
 ' The program's state lives in one module, and its forms share one UI thread
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -7,6 +8,11 @@ Module TestSetup
     ''' <summary>Calls one of modStartup's private procedures, as the program's own code does.</summary>
     Function CallStartup(ByVal name As String) As Object
         Return GetType(modStartup).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+    End Function
+
+    ''' <summary>The values of the list in an address that EncodeDataFrame built.</summary>
+    Function EncodedList(ByVal address As String) As Decimal()
+        Return JArray.Parse(address.Substring(address.IndexOf("&list=") + 6)).Select(Function(v) v.Value(Of Decimal)()).ToArray()
     End Function
 
     ''' <summary>Lets the forms' timers and messages run for the given time.</summary>
