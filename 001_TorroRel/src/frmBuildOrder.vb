@@ -83,7 +83,7 @@ Public Class frmBuildOrder
             For rowcount = 0 To Me.dgOrder.Rows.Count - 1
                 strOrderResult = objService.NewOrderItem(sUserKey, strOrderCode, Me.dgOrder.Item(0, rowcount).Value.ToString, CInt(Me.dgOrder.Item(1, rowcount).Value.ToString))
                 If strOrderResult <> "Added" Then
-                    System.Windows.Forms.MessageBox.Show("Unable to add item " & sBarcodes(rowcount) & " to order. " & strOrderResult, "Add To Order Error", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
+                    System.Windows.Forms.MessageBox.Show("Unable to add item " & Me.dgOrder.Item(0, rowcount).Value.ToString & " to order. " & strOrderResult, "Add To Order Error", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
                 End If
             Next
 

@@ -51,12 +51,7 @@ Public Class ScannerLoopTests
         Assert.Equal("0x1A2B3C4D", scannerID)
         Assert.Equal({"1A2B3C4D"}, File.ReadAllLines(Path.Combine(devices, "COM3.txt")))
         Assert.Equal("Purging barcodes from scanner..", scannerStateMessage)
-        Dim browserLog As String = Path.Combine(devices, "browser.log")
-        Dim until As Date = Date.Now.AddSeconds(10)
-        Do Until File.Exists(browserLog) OrElse Date.Now > until
-            Threading.Thread.Sleep(50)
-        Loop
-        Dim address As String = File.ReadAllText(browserLog).Trim()
+        Dim address As String = OpenedAddress(Path.Combine(devices, "browser.log"))
         Assert.StartsWith("http://localhost:8089/attach?uuid=0x1A2B3C4D-PC-UUID&tick=4&list=", address)
         Assert.Equal({1234D, 2D, 5678D, 5D}, EncodedList(address))
         Assert.Empty(barcodes)

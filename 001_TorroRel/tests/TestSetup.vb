@@ -15,6 +15,15 @@ Module TestSetup
         Return JArray.Parse(address.Substring(address.IndexOf("&list=") + 6)).Select(Function(v) v.Value(Of Decimal)()).ToArray()
     End Function
 
+    ''' <summary>The address the browser stand-in was asked to open, waiting for it to record it.</summary>
+    Function OpenedAddress(ByVal browserLog As String) As String
+        Dim until As Date = Date.Now.AddSeconds(10)
+        Do Until IO.File.Exists(browserLog) OrElse Date.Now > until
+            Threading.Thread.Sleep(50)
+        Loop
+        Return IO.File.ReadAllText(browserLog).Trim()
+    End Function
+
     ''' <summary>Lets the forms' timers and messages run for the given time.</summary>
     Sub Pump(ByVal milliseconds As Integer)
         Dim until As Date = Date.Now.AddMilliseconds(milliseconds)
