@@ -29,7 +29,7 @@ Public Class BuildOrderTests
             For Each c As Char In code & vbCr
                 onKeyPress.Invoke(form, {New KeyPressEventArgs(c)})
             Next
-            Pump(700)
+            PumpUntil(Function() Not form.timeOrder.Enabled)
         Next
     End Sub
 
@@ -100,10 +100,7 @@ Public Class BuildOrderTests
         client.NewOrderCodeAsync("key-7")
 
         ' The event comes through the form thread's messages, as it does in the program
-        Dim until As Date = Date.Now.AddSeconds(10)
-        Do While orderCode Is Nothing AndAlso Date.Now < until
-            Pump(50)
-        Loop
+        PumpUntil(Function() orderCode IsNot Nothing)
         Assert.Equal("key-7", BarCodeService.BarCodeServiceStandIn.Orders(orderCode).Key)
     End Sub
 End Class

@@ -43,13 +43,12 @@ Public Class StartupTests
     Public Sub TheLogWindowShowsTheLatestStateMessageAndSurvivesClosing()
         objMain.Show()
         scannerStateMessage = "Searching for scanner COM Port.."
-        Pump(700)
+        PumpUntil(Function() objMain.txtLog.Text.Contains(scannerStateMessage))
         scannerStateMessage = "Scanner connected (COM3)"
-        Pump(700)
+        PumpUntil(Function() objMain.txtLog.Text.Contains(scannerStateMessage))
         Assert.EndsWith("Searching for scanner COM Port.." & vbCrLf & "Scanner connected (COM3)" & vbCrLf, objMain.txtLog.Text)
 
         objMain.Close()
-        Pump(100)
         Assert.False(objMain.IsDisposed)
         Assert.False(objMain.Visible)
 
@@ -61,7 +60,6 @@ Public Class StartupTests
     <Fact>
     Public Sub TheVersionMenuShowsTheVersion()
         objMenu2.PerformClick()
-        Pump(100)
 
         Dim shown As frmVersion = Application.OpenForms.OfType(Of frmVersion)().Single()
         Assert.Equal("Version " & Application.ProductVersion, shown.lblVersion.Text)

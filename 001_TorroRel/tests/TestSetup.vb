@@ -24,10 +24,10 @@ Module TestSetup
         Return IO.File.ReadAllText(browserLog).Trim()
     End Function
 
-    ''' <summary>Lets the forms' timers and messages run for the given time.</summary>
-    Sub Pump(ByVal milliseconds As Integer)
-        Dim until As Date = Date.Now.AddMilliseconds(milliseconds)
-        Do While Date.Now < until
+    ''' <summary>Lets the forms' timers and messages run until the condition holds, ten seconds at most.</summary>
+    Sub PumpUntil(ByVal condition As Func(Of Boolean))
+        Dim until As Date = Date.Now.AddSeconds(10)
+        Do Until condition() OrElse Date.Now > until
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         Loop
