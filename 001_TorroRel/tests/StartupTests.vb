@@ -62,7 +62,8 @@ Public Class StartupTests
         objMenu2.PerformClick()
 
         Dim shown As frmVersion = Application.OpenForms.OfType(Of frmVersion)().Single()
-        Assert.Equal("Version " & Application.ProductVersion, shown.lblVersion.Text)
+        Dim version = GetType(frmVersion).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyInformationalVersionAttribute), False)
+        Assert.Equal("Version " & version.Cast(Of Reflection.AssemblyInformationalVersionAttribute)().Single().InformationalVersion, shown.lblVersion.Text)
         shown.Close()
     End Sub
 End Class
