@@ -2,7 +2,6 @@ Public Class StartupTests
     <Fact>
     Public Sub QtyCodesAndRepeatScansShapeTheEncodedList()
         BarcodeListReset()
-        scannerLastBarcodeIndex = -1
         scannerID = "0x1A2B"
         pcUUID = "PC-1"
         For Each code In {"QTY4", "1234", "1234", "5678", "QTY5", "QTY3", "90", "QTY2", "QTY0"}
