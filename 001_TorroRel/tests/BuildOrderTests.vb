@@ -12,7 +12,7 @@ Public Class BuildOrderTests
 
     Public Sub New()
         Environment.SetEnvironmentVariable("BROWSER_STUB_LOG", browserLog)
-        Environment.SetEnvironmentVariable("FINISHED_ORDER_BASE", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "browser.sh") & """ ""http://localhost:8089/FinishedOrder.aspx")
+        Environment.SetEnvironmentVariable("FINISHED_ORDER_BASE", BehindBrowser("http://localhost:8089/FinishedOrder.aspx"))
         form.Show()
     End Sub
 

@@ -12,7 +12,7 @@ Public Class ScannerLoopTests
         Environment.SetEnvironmentVariable("WMI_STUB_DIR", devices)
         Environment.SetEnvironmentVariable("CSP2_STUB_DIR", devices)
         Environment.SetEnvironmentVariable("BROWSER_STUB_LOG", Path.Combine(devices, "browser.log"))
-        configSettings = New Config With {.attachRedirect = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "browser.sh") & """ ""http://localhost:8089/attach"}
+        configSettings = New Config With {.attachRedirect = BehindBrowser("http://localhost:8089/attach")}
         CloseScanner()
         BarcodeListReset()
         COMPort = 0

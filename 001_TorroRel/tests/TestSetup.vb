@@ -15,6 +15,11 @@ Module TestSetup
         Return JArray.Parse(address.Substring(address.IndexOf("&list=") + 6)).Select(Function(v) v.Value(Of Decimal)()).ToArray()
     End Function
 
+    ''' <summary>An address that Mono's Process.Start opens through the browser stand-in beside the tests.</summary>
+    Function BehindBrowser(ByVal address As String) As String
+        Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "browser.sh") & """ """ & address
+    End Function
+
     ''' <summary>The address the browser stand-in was asked to open, waiting for it to record it.</summary>
     Function OpenedAddress(ByVal browserLog As String) As String
         Dim until As Date = Date.Now.AddSeconds(10)
