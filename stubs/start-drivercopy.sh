@@ -19,4 +19,4 @@ cp "$root"/002_DriverCopy/src/bin/Debug/net48/* "$run/app/"
 cd "$run/app"
 MONO_EVENTLOG_TYPE="local:$run/eventlog" mono DriverCopy.exe
 echo "installed driver: $(stat -c %s 'c:\windows\system32\Drivers\ser2pl64.sys') bytes"
-if [ -d "$run/eventlog" ]; then cat "$run"/eventlog/*/*; fi
+if [ -d "$run/eventlog" ]; then find "$run/eventlog" -type f -exec cat {} +; fi

@@ -26,4 +26,6 @@ export WMI_STUB_DIR="$run/devices" CSP2_STUB_DIR="$run/devices" BROWSER_STUB_LOG
 export MONO_PATH="$run/stubs" LD_LIBRARY_PATH="$run/stubs${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 display=""
 [ -n "${DISPLAY:-}" ] || display="xvfb-run -a"
-exec $display mono "$root/001_TorroRel/src/bin/Debug/net48/TorroRel.exe"
+# Mono names another process after its executable file: a copy of mono named TorroRel lets Main find a running TorroRel.
+cp "$(readlink -f "$(command -v mono)")" "$run/stubs/TorroRel" 2>/dev/null || [ -x "$run/stubs/TorroRel" ]
+exec $display "$run/stubs/TorroRel" "$root/001_TorroRel/src/bin/Debug/net48/TorroRel.exe"

@@ -616,6 +616,7 @@ Module modStartup
         'Close the application tread
         CTSStateTimer.Stop()
         CloseScanner()
+        trayIcon.Dispose()
         Application.ExitThread()
 
     End Sub

@@ -99,6 +99,21 @@ Public Class ScannerLoopTests
     End Sub
 
     <Fact>
+    Public Sub ExitStopsTheLoopAndClosesTheScanner()
+        WriteDevices("COM3", "1A2B3C4D")
+        NextTicks(2)
+        Assert.Equal(1, scannerState)
+
+        ' Exit's ExitThread disposes the clicking thread's forms: a thread of its own keeps the shared ones.
+        Dim click As New Threading.Thread(Sub() objMenu3.PerformClick())
+        click.Start()
+        click.Join()
+
+        Assert.False(CTSStateTimer.Enabled)
+        Assert.Equal(0, scannerState)
+    End Sub
+
+    <Fact>
     Public Sub GetPCUUIDReadsTheUUID()
         WriteDevices("Win32_ComputerSystemProduct", "UUID=4C4C4544-0042-3510-8052-B4C04F4A4D32" & vbTab & "Name=PC")
 
