@@ -51,37 +51,24 @@ Public Class Encryption
         Return encryptedString_bytes
     End Function
     Public Function Encrypt(ByVal argString As String) As String
-        ' Create an array of bytes of the size of the string
-        ' passed into the function
-        Dim arrString(argString.Length - 1) As Byte
-        Dim arrChars() As Char
+        ' Convert the string passed into the function into its UTF-8
+        ' bytes, which hold every character
+        Dim arrString() As Byte = System.Text.Encoding.UTF8.GetBytes(argString)
         Dim i As Integer
-        Dim intArrLowerBound As Integer = 0
-        ' Convert the string passed into the function into a char array
-        arrChars = argString.ToCharArray()
-        ' Now loop through the char array and add each Ascii code
-        ' to the byte array. If required, this loop can easily
-        ' be changed to a recursive call to 'convert' each char 
-        ' into its Ascii equivalent
-        For i = intArrLowerBound To argString.Length - 1
-            arrString(i) = Asc(arrChars(i))
-        Next i
-        ' now that the string is in bytes, let's free up the memory
-        ' used for the char array
-        Erase arrChars
         ' call the encryption routine passing the newly-populated
         ' array, and receiving the encrypted bytes in return
         '  NOTE: Since they are returned in a byte array, you 
         '  can't just convert them to a string as you'd expect, 
         '  you need to take each element and run them through the 
-        '  Chr() function
+        '  ChrW() function
         Dim retVals() As Byte = Encrypt(arrString)
         ' rather than do a string concatenation, use a stringbuilder obj.
         Dim strBuilder As New System.Text.StringBuilder()
         ' Now we need to run each element of the byte array through
-        ' Chr() function, and add the results into strBuilder
+        ' ChrW() function (one char per byte, whatever the code page),
+        ' and add the results into strBuilder
         For i = 0 To retVals.Length - 1
-            strBuilder.Append(Chr(retVals(i)))
+            strBuilder.Append(ChrW(retVals(i)))
         Next i
         ' return the ciphertext string.
         Erase retVals
@@ -110,16 +97,11 @@ Public Class Encryption
         Dim intArrLowerBound As Integer = 0
         arrChars = argString.ToCharArray()
         For i = intArrLowerBound To argString.Length - 1
-            arrString(i) = CByte(Asc(arrChars(i)))
+            arrString(i) = CByte(AscW(arrChars(i)))
         Next i
         Erase arrChars
         Dim retVals() As Byte = Decrypt(arrString)
-        Dim strBuilder As New System.Text.StringBuilder()
-        For i = 0 To retVals.Length - 1
-            strBuilder.Append(Chr(retVals(i)))
-        Next i
-        Erase retVals
-        Return (strBuilder.ToString)
+        Return System.Text.Encoding.UTF8.GetString(retVals)
     End Function
     ' Security Key (key and byteIVector) are typically stored outside
     '  of the code,and would probably be accessed via a method call 

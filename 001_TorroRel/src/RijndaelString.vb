@@ -66,7 +66,7 @@ Public Class RijndaelString
         For nIndex As Integer = 0 To UBound(strVarVals)
             Dim varval As Array
 
-            varval = Split(CStr(strVarVals(nIndex)), "=")
+            varval = Split(CStr(strVarVals(nIndex)), "=", 2)
             If UBound(varval) > 0 Then
                 strKey = varval(0).ToString()
                 strValue = varval(1).ToString()

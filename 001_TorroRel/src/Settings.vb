@@ -96,8 +96,15 @@ Public Class Settings
                     objRow = objTable.Rows(i)
                     ' Check if this row has the key value we are after
                     If CType(objRow.Item("Key"), String).ToUpper = sKey.ToUpper Then
-                        ' This is the row to delete
-                        objTable.Rows(i).Delete()
+                        ' This is the row to delete, then write the file without it
+                        objTable.Rows.RemoveAt(i)
+                        If _bEncryptFile = True Then
+                            Dim objMemoryStream As New MemoryStream
+                            _objDataset.WriteXml(objMemoryStream)
+                            File.WriteAllBytes(_sXMLFilename, New Encryption().Encrypt(objMemoryStream.ToArray))
+                        Else
+                            _objDataset.WriteXml(_sXMLFilename)
+                        End If
                         ' exit the loop
                         Exit For
                     End If
@@ -224,6 +231,8 @@ Public Class Settings
         Try
             ' If we haven't populated the filename, take a stab at one
             If _sXMLFilename.Trim.Length = 0 Then SetupFileName()
+            ' Start from the settings already in the file, so that they are kept
+            If _objDataset Is Nothing Then GetDataFromFile(sSection, _bEncryptFile)
             If _objDataset Is Nothing Then
                 ' If we haven't instantiated a dataset yet
                 ' Create the dataset
@@ -345,7 +354,7 @@ Public Class Settings
                 sPath = Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly.Location)
             Else
                 ' Otherwise just use the path specified
-                sPath = Path.GetDirectoryName(_sAlternatePath)
+                sPath = _sAlternatePath.TrimEnd("\"c, "/"c)
             End If
             If _sAlternateName.Trim = "" Then
                 ' If someone did not specify an alternate

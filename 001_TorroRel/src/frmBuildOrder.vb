@@ -57,7 +57,8 @@ Public Class frmBuildOrder
             'clear string variable as barcode scanner preappends keys each time it is activated
             sString = ""
         Catch ex As Exception
-
+            ' a code that can't be read is dropped, so that the next scan starts afresh
+            sString = ""
         End Try
     End Sub
 

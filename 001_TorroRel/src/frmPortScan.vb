@@ -12,7 +12,7 @@ Public Class frmPortScan
 
             fAcuCare = False
             For Each obj As ManagementObject In info
-                If CStr(obj("Name")).StartsWith("Prolific USB-to-Serial") Then
+                If Convert.ToString(obj("Name")).StartsWith("Prolific USB-to-Serial") Then
                     'Record this to look in the results as well.
                     results = CStr(obj.Item("Name")).Trim
                     nPosition = CInt(results.IndexOf("(COM"))

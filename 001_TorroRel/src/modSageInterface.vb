@@ -104,6 +104,8 @@ Module modSageInterface
                                 Exit Do
                             End If
                         End If
+                        ' The walk goes on after the label, not from the window before it
+                        If sFieldDesc = "Bar Code" Then NextWin = GetWindow(NextWin, GW_HWNDNEXT)
                     End If
                 End If
 

@@ -240,8 +240,8 @@ Module modStartup
 
     ''' <summary>
     ''' "QTY" codes apply to the most recently scanned order. With A, QTY5, QTY3, order A gets
-    ''' quantity 8, and QTY0 resets it to 0. A QTY code before any order is ignored, and a
-    ''' non-numeric suffix makes CDec throw.
+    ''' quantity 8, and QTY0 resets it to 0. A QTY code before any order, or with a non-numeric
+    ''' suffix, is ignored.
     ''' </summary>
     Public Sub BarcodeListAdd(ByVal barcode As String)
         Dim newIndex As Integer
@@ -252,7 +252,7 @@ Module modStartup
             If scannerLastBarcodeIndex = -1 Then
                 Return
             End If
-            quantity = CDec(barcode.Substring(3))
+            If Not Decimal.TryParse(barcode.Substring(3), quantity) Then Return
             If quantity = 0 Then
                 barcodes(scannerLastBarcodeIndex).quantity = 0
             Else
@@ -283,7 +283,8 @@ Module modStartup
     End Sub
     ''' <summary>
     ''' Builds a flat array of alternating id and value. The value is the quantity when one was set,
-    ''' else the scan count, so order 1234 scanned twice gives [1234,2]. Ids must convert with CInt.
+    ''' else the scan count, so order 1234 scanned twice gives [1234,2]. An id that is not a whole
+    ''' number, such as the empty one of a failed packet, is left out.
     ''' </summary>
     Public Function EncodeDataFrame() As String
 
@@ -292,7 +293,7 @@ Module modStartup
         Dim arr As JArray = New JArray
 
         For i = 0 To barcodes.Count - 1
-            j = CInt(barcodes(i).id)
+            If Not Integer.TryParse(barcodes(i).id, j) Then Continue For
             arr.Add(j)
             If barcodes(i).quantity <> 0 Then
                 arr.Add(barcodes(i).quantity)

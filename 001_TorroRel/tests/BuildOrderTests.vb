@@ -66,6 +66,9 @@ Public Class BuildOrderTests
 
         Scan("QTY0")
         Assert.Equal({"501 x 1", "502 x 1"}, Grid())
+
+        Scan("QTYx", "503")
+        Assert.Equal({"501 x 1", "502 x 1", "503 x 1"}, Grid())
     End Sub
 
     <Fact>

@@ -58,6 +58,15 @@ Public Class ScannerLoopTests
     End Sub
 
     <Fact>
+    Public Sub CodesThatAreNotNumbersAreLeftOutOfTheList()
+        WriteDevices("COM3", "1A2B3C4D", "1234", "QTYx", "AB12")
+
+        NextTicks(4)
+
+        Assert.Equal({1234D, 1D}, EncodedList(OpenedAddress(Path.Combine(devices, "browser.log"))))
+    End Sub
+
+    <Fact>
     Public Sub WithoutAMatchingPortTheSearchIsRetriedAfterTheDelay()
         WriteDevices("Win32_PnPEntity", "Name=USB Input Device", "Name=Communications Port (COM1)")
 
@@ -123,7 +132,7 @@ Public Class ScannerLoopTests
 
     <Fact>
     Public Sub PortScanFindsTheProlificPort()
-        WriteDevices("Win32_PnPEntity", "Name=USB Serial Port (COM3)", "Name=Prolific USB-to-Serial Comm Port (COM5)")
+        WriteDevices("Win32_PnPEntity", "Name=USB Serial Port (COM3)", "DeviceID=ROOT\UNNAMED", "Name=Prolific USB-to-Serial Comm Port (COM5)")
 
         Using scan As New frmPortScan
             Assert.Equal(5, scan.GetSerialPort())

@@ -9,6 +9,7 @@ Public Class SecurityTests
         Assert.Equal(bytes, crypto.Decrypt(crypto.Encrypt(bytes)))
         Assert.NotEqual("order 1234", crypto.Encrypt("order 1234"))
         Assert.Equal("order 1234", crypto.Decrypt(crypto.Encrypt("order 1234")))
+        Assert.Equal("Straße 5 € 注文", crypto.Decrypt(crypto.Encrypt("Straße 5 € 注文")))
     End Sub
 
     <Fact>
@@ -29,19 +30,29 @@ Public Class SecurityTests
     <InlineData(True)>
     Public Sub SettingsSaveReadBackAndDelete(ByVal encrypted As Boolean)
         Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Dim writer As New Settings(True) With {.AlternateFullFilename = file, .Encrypt = encrypted}
-        writer.SaveSetting("Scanner", "Port", "COM3")
-        writer.SaveSetting("Scanner", "Battery", True)
+        Dim open = Function() New Settings(True) With {.AlternateFullFilename = file, .Encrypt = encrypted}
+        open().SaveSetting("Scanner", "Port", "COM3")
+        open().SaveSetting("Scanner", "Battery", True)
 
-        Dim reader As New Settings(True) With {.AlternateFullFilename = file, .Encrypt = encrypted}
+        Dim reader As Settings = open()
         Assert.Equal("COM3", reader.GetSetting("Scanner", "Port", "none"))
         Assert.True(reader.GetSetting("Scanner", "Battery", False))
 
         Assert.True(reader.DeleteSetting("Scanner", "Port"))
+        Assert.Equal("none", open().GetSetting("Scanner", "Port", "none"))
         reader.SaveSetting("Scanner", "Battery", False)
-        Dim after As New Settings(True) With {.AlternateFullFilename = file, .Encrypt = encrypted}
+        Dim after As Settings = open()
         Assert.Equal("none", after.GetSetting("Scanner", "Port", "none"))
         Assert.False(after.GetSetting("Scanner", "Battery", True))
         IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsFileLiesInTheAlternateFolder()
+        Dim settings As New Settings(True) With {.AlternatePath = "C:\Scan", .AlternateName = "Orders"}
+
+        settings.GetSetting("Scanner", "Port", "none")
+
+        Assert.Equal("C:\Scan\orders.xml", settings.AlternateFullFilename)
     End Sub
 End Class

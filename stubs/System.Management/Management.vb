@@ -3,8 +3,9 @@
 ' beside the exe or in a folder on MONO_PATH. It answers
 '     SELECT * FROM <class> [WHERE <property> LIKE '<pattern>' [AND ...]]
 ' from the instances listed in <class>.txt in the folder named by WMI_STUB_DIR: one instance a line,
-' Property=Value pairs separated by tabs. % in a pattern matches any run of characters. Only the
-' members the program calls are here.
+' Property=Value pairs separated by tabs; a property a line leaves out is Nothing, as WMI gives an
+' unset one. % in a pattern matches any run of characters. Only the members the program calls are
+' here.
 Imports System.IO
 Imports System.Text.RegularExpressions
 
@@ -90,7 +91,9 @@ Public Class ManagementBaseObject
 
     Default Public ReadOnly Property Item(ByVal propertyName As String) As Object
         Get
-            Return properties(propertyName)
+            Dim value As Object = Nothing
+            properties.TryGetValue(propertyName, value)
+            Return value
         End Get
     End Property
 End Class
