@@ -57,6 +57,10 @@ namespace DriverCopy
             catch (Exception)
             {
             }
+            finally
+            {
+                objEventLog.Dispose();
+            }
         }
     }
 }
