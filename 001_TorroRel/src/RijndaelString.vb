@@ -55,7 +55,7 @@ Public Class RijndaelString
         'Return the converted data
         Return Encoding.UTF8.GetString(enc.ToArray())
     End Function
-    Public Function DecryptToStringDistionary(ByVal StrToDecrypt As String) As Dictionary(Of String, String)
+    Public Function DecryptToStringDictionary(ByVal StrToDecrypt As String) As Dictionary(Of String, String)
         Dim DecryptedString As String
         DecryptedString = DecryptToString(StrToDecrypt)
         'the variable string has ampersands seperating it, but each key value is delimited with an equals sign
@@ -84,14 +84,14 @@ Public Class RijndaelString
 
     Public Function VariableFromEncryptedString(ByVal StrToDecrypt As String, ByVal VariableName As String) As Integer
         Dim dict As New Dictionary(Of String, String)
-        dict = DecryptToStringDistionary(StrToDecrypt)
+        dict = DecryptToStringDictionary(StrToDecrypt)
 
         Return dict(VariableName)
     End Function
 
     Public Function DaysOld(ByVal StrToDecrypt As String) As Integer
         Dim dict As New Dictionary(Of String, String)
-        dict = DecryptToStringDistionary(StrToDecrypt)
+        dict = DecryptToStringDictionary(StrToDecrypt)
         Dim strDate = dict.Item("date")
         Dim DateCreated As Date
         Date.TryParse(strDate, DateCreated)

@@ -17,7 +17,7 @@ Public Class SecurityTests
         Dim rijndael As New RijndaelString
         Dim query As String = rijndael.EncryptVariablesForQuerystring("ordercode=4711")
 
-        Dim variables = rijndael.DecryptToStringDistionary(query)
+        Dim variables = rijndael.DecryptToStringDictionary(query)
 
         Assert.Equal("4711", variables("ordercode"))
         Assert.True(variables.ContainsKey("time"))
