@@ -14,14 +14,14 @@ namespace DriverCopy
                 if (File.Exists("c:\\windows\\system32\\Drivers\\ser2pl64.sys"))
                 {
                     string strFile;
-                    FileInfo fleMSXML;
+                    FileInfo fleDriver;
 
                     // confirm that the correct driver is inplace, if not, replace it with the correct one
 
-                    fleMSXML = new FileInfo("c:\\windows\\system32\\Drivers\\ser2pl64.sys");
+                    fleDriver = new FileInfo("c:\\windows\\system32\\Drivers\\ser2pl64.sys");
                     // Size is the only check; any driver whose length differs from 97280 bytes is
                     // replaced, and a same-sized different file is left alone.
-                    if (fleMSXML.Length != 97280)
+                    if (fleDriver.Length != 97280)
                     {
                         strFile = System.Windows.Forms.Application.StartupPath;
                         // StartupPath normally has no trailing backslash, so one is added before
