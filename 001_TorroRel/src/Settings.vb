@@ -227,7 +227,7 @@ Public Class Settings
         Dim objTable As DataTable
         Dim objMemoryStream As MemoryStream
         Dim dsFileStream As FileStream
-        Dim bXMLEncryptor As Encryption
+        Dim objXMLEncryptor As Encryption
         Try
             ' If we haven't populated the filename, take a stab at one
             If _sXMLFilename.Trim.Length = 0 Then SetupFileName()
@@ -276,8 +276,8 @@ Public Class Settings
                 ' Serialize the XML to this memory stream
                 _objDataset.WriteXml(objMemoryStream)
                 ' Encrypt it
-                bXMLEncryptor = New Encryption
-                Dim bytesEncrypted As Byte() = bXMLEncryptor.Encrypt(objMemoryStream.ToArray)
+                objXMLEncryptor = New Encryption
+                Dim bytesEncrypted As Byte() = objXMLEncryptor.Encrypt(objMemoryStream.ToArray)
                 ' Save the data to a filestream
                 dsFileStream = New FileStream(_sXMLFilename, FileMode.Create)
                 dsFileStream.Write(bytesEncrypted, 0, bytesEncrypted.Length)
@@ -329,8 +329,8 @@ Public Class Settings
                 Dim bytesReadFromFile(i - 1) As Byte
                 objFileReader.Read(bytesReadFromFile, 0, i)
                 objFileReader.Close()
-                Dim bXMLDecryptor As New Encryption
-                Dim bytedecrypted As Byte() = bXMLDecryptor.Decrypt(bytesReadFromFile)
+                Dim objXMLDecryptor As New Encryption
+                Dim bytedecrypted As Byte() = objXMLDecryptor.Decrypt(bytesReadFromFile)
                 Dim xmlMemoryStream As New MemoryStream(bytedecrypted)
                 _objDataset.ReadXml(xmlMemoryStream)
             Else
