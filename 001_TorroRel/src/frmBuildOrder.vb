@@ -27,7 +27,7 @@ Public Class frmBuildOrder
                         If nRowIndex >= 0 Then Me.dgOrder.Item(1, nRowIndex).Value = 1
                     Else
                         QuantityCount += CInt(sString.Trim().Substring(3))
-                        If nRowIndex >= 0 Then Me.dgOrder.Item(1, nRowIndex).Value = CInt(QuantityCount)
+                        If nRowIndex >= 0 Then Me.dgOrder.Item(1, nRowIndex).Value = QuantityCount
                     End If
                 Else
                     Dim blnMatch As Boolean = False

@@ -15,10 +15,10 @@ Public Class frmPortScan
                 If Convert.ToString(obj("Name")).StartsWith("Prolific USB-to-Serial") Then
                     'Record this to look in the results as well.
                     results = CStr(obj.Item("Name")).Trim
-                    nPosition = CInt(results.IndexOf("(COM"))
+                    nPosition = results.IndexOf("(COM")
                     If nPosition >= 0 Then
                         results = results.Substring(nPosition + 4)
-                        nPosition = CInt(results.IndexOf(")"))
+                        nPosition = results.IndexOf(")")
                         If nPosition >= 0 Then
                             results = results.Substring(0, nPosition)
                             fAcuCare = True
