@@ -465,9 +465,7 @@ Module modStartup
                 MessageBox.Show("Disabling scanner read to preserve scanner battery" & vbCrLf & "Press OK to resume scanner reads", "Elvirio Scan " & tick & " - " & lastReadTick & " - " & tick - lastReadTick & " - " & r, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 lastReadTick = tick
             End If
-            If r < 1 Then
-                pollingErrorTicks += 1
-            End If
+            pollingErrorTicks += 1
             ' After 10 failed checks in a row, the scanner is closed and the port search starts
             ' over. Any successful check resets the count.
             If pollingErrorTicks = 10 Then
@@ -500,25 +498,24 @@ Module modStartup
 
         ' Parse results of barcode scans
         Dim buf(0 To 100) As Byte
-        Dim lr As Long
-        Dim lr2 As Long
-        Dim tmp As String
+        Dim packetIndex As Long
+        Dim packetLength As Long
+        Dim barcode As String
         Dim i As Long
-        Dim c(0 To 50) As String
         ' Packets are indexed from 0 to r - 1.
-        For lr = 0 To r - 1
-            tmp = ""
-            lr2 = csp2GetPacket(buf, lr, 100)
-            If lr2 > 0 Then
+        For packetIndex = 0 To r - 1
+            barcode = ""
+            packetLength = csp2GetPacket(buf, packetIndex, 100)
+            If packetLength > 0 Then
                 ' Drops the first two and last four bytes of each packet, so a 12-byte packet
                 ' yields bytes 2-7, six characters. A failed packet still passes an empty string.
-                For i = 2 To lr2 - 5
-                    tmp &= Chr(buf(i))
+                For i = 2 To packetLength - 5
+                    barcode &= Chr(buf(i))
                 Next
             End If
 
-            ' Push barcode to deque
-            BarcodeListAdd(tmp)
+            ' Add the barcode to the list
+            BarcodeListAdd(barcode)
         Next
 
         ' Reuses the read just done rather than querying again.
@@ -602,8 +599,6 @@ Module modStartup
     End Sub
     Private Sub MenuItem2_Click(sender As System.Object, e As System.EventArgs) Handles objMenu2.Click
         'Show our app version
-        Dim objVersion As frmVersion = New frmVersion
-
         Try
             frmVersion.Show()
 
